@@ -104,7 +104,7 @@ Public Class MainWindow
     Public Declare Auto Sub RemoveClipboardFormatListener Lib "user32.dll" (ByVal hwnd As IntPtr)
     Public Declare Auto Function GetForegroundWindow Lib "user32.dll" () As IntPtr
     Public Declare Ansi Function SendMessage Lib "user32.dll" Alias "SendMessageA" (ByVal hwnd As IntPtr, ByVal msg As UInteger, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
-    Public Declare Auto Function FindWindow Lib "user32.dll" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
+    Public Declare Auto Function FindWindow Lib "user32.dll" (<MarshalAs(UnmanagedType.LPTStr)> ByVal lpClassName As String, <MarshalAs(UnmanagedType.LPTStr)> ByVal lpWindowName As String) As IntPtr
 
     Private Sub GetVersionInfo()
         Dim ta As AssemblyTitleAttribute = CType(System.Attribute.GetCustomAttribute(System.Reflection.Assembly.GetExecutingAssembly(), GetType(System.Reflection.AssemblyTitleAttribute)), AssemblyTitleAttribute)
@@ -276,6 +276,11 @@ Public Class MainWindow
             dlg.ShowDialog()
             Me.Close()
             Exit Sub
+        End If
+
+        'バーコード作成用機能利用可能化
+        If File.Exists(My.Computer.FileSystem.CombinePath(Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), "DotNetBarcode.dll")) Then
+            bEnableCreateBarCode = True
         End If
 
         Call GetVersionInfo()
@@ -541,7 +546,7 @@ Public Class MainWindow
             Case &H31D
                 If Not bPause Then
                     Try
-                        If Clipboard_ContainsImage() Then
+                        If Clipboard_ContainsImage() OrElse (bEnableCreateBarCode AndAlso Clipboard_ContainsText()) Then
                             ' The foreground window is taken now, before any delay, so it is the
                             ' window that was active when the copy happened.
                             hActiveWindow = GetForegroundWindow()
@@ -652,6 +657,14 @@ Public Class MainWindow
                     CaptureWindowPool.Add(ulPrivateNumber, NewCaptureWindow)
                     ulPrivateNumber = ulPrivateNumber + 1UL
                 End If
+            Else
+                Try
+                    ' CopyBarcode is a separate method so that a missing DotNetBarcode.dll fails when
+                    ' that method is JIT-compiled, which raises FileNotFoundException here inside this
+                    ' Try rather than when this method is compiled.
+                    CopyBarcode()
+                Catch ex As FileNotFoundException
+                End Try
             End If
             If bolSound Then
                 Media.SystemSounds.Beep.Play()
