@@ -91,6 +91,10 @@ static void handle(XEvent *ev)
 	int i;
 
 	if (ev->type == fixes_event + XFixesSelectionNotify) {
+		/* A copy under Mono first empties the clipboard (owner None), then takes it: like
+		 * Windows, that is one update. */
+		if (((XFixesSelectionNotifyEvent *)ev)->owner == None)
+			return;
 		for (i = 0; i < n_listeners; i++)
 			post(listeners[i], WM_CLIPBOARDUPDATE, 0, 0);
 	} else if (ev->type == KeyPress) {

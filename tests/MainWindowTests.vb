@@ -78,6 +78,8 @@ Public Class MainWindowTests
         Assert.True(opened)
         Assert.True(WaitFor(Function() mw.IsDisposed OrElse Not mw.Visible))
         Assert.DoesNotContain("WaitWindow0", mw.Text)
+        ' Mono leaves the tray icon of a form closed during Load, and its finalizer ends the test run badly.
+        mw.NotifyIcon1.Dispose()
     End Sub
 
     <Theory>
@@ -129,13 +131,12 @@ Public Class MainWindowTests
     <Fact>
     Public Sub ClipboardImageOpensACaptureWindowUnlessPaused()
         Start(False, "FileNameBase", "/tmp/shots/Base-", "boolNoShow", 1)
+        Clipboard.SetImage(New Bitmap(8, 8))
+        Assert.True(WaitFor(Function() MainWindow.CaptureWindowPool.Count = 1))
         MainWindow.bPause = True
         Clipboard.SetImage(New Bitmap(8, 8))
         WaitFor(Function() False, 1000)
-        Assert.Empty(MainWindow.CaptureWindowPool)
-        MainWindow.bPause = False
-        Clipboard.SetImage(New Bitmap(8, 8))
-        Assert.True(WaitFor(Function() MainWindow.CaptureWindowPool.Count = 1))
+        Assert.Equal(1, MainWindow.CaptureWindowPool.Count)
     End Sub
 
     <Theory>
