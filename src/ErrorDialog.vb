@@ -15,14 +15,15 @@ Public Class ErrorDialog
     Public Overloads Shared Function ShowMessage(strErrorText As String, strErrorInfo As String, _
                                                  Optional strErrorTitle As String = "エラー") As DialogResult
         ' ダイアログを初期化してタイトルを設定
-        Dim dlgError As New ErrorDialog()
-        dlgError.m_strErrorTitle = strErrorTitle
-        dlgError.m_strErrorText = strErrorText
-        dlgError.m_strErrorInfo = strErrorInfo
+        Using dlgError As New ErrorDialog()
+            dlgError.m_strErrorTitle = strErrorTitle
+            dlgError.m_strErrorText = strErrorText
+            dlgError.m_strErrorInfo = strErrorInfo
 
-        ' Returns OK when btnOK is clicked, Enter or Esc included; closing from the title bar
-        ' returns Cancel.
-        Return dlgError.ShowDialog()
+            ' Returns OK when btnOK is clicked, Enter or Esc included; closing from the title bar
+            ' returns Cancel.
+            Return dlgError.ShowDialog()
+        End Using
     End Function
 
     Private Sub ErrorDialog_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load

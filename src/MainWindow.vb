@@ -234,6 +234,7 @@ Public Class MainWindow
                         Exit Sub
                     End If
                 Next
+                miPause_Click(Nothing, Nothing)
             ElseIf CommandLineArgs(1).Equals("/P:OFF", System.StringComparison.OrdinalIgnoreCase) Then
                 For Each srcprocess As Process In Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName)
                     Dim hWindow As IntPtr
@@ -244,7 +245,6 @@ Public Class MainWindow
                         Exit Sub
                     End If
                 Next
-                miPause_Click(Nothing, Nothing)
             ElseIf CommandLineArgs(1).Equals("/O", System.StringComparison.OrdinalIgnoreCase) Then
                 ' Both /O and an executable named like "CaptureSaveAs_o.exe" select the INI file
                 ' instead of the registry.
@@ -604,12 +604,12 @@ Public Class MainWindow
 
                 m.Result = IntPtr.Zero
             Case WM_PAUSE_OFF
-                bPause = False
+                bPause = True
                 miPause_Click(Nothing, Nothing)
 
                 m.Result = IntPtr.Zero
             Case WM_PAUSE_ON
-                bPause = True
+                bPause = False
                 miPause_Click(Nothing, Nothing)
 
                 m.Result = IntPtr.Zero

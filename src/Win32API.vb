@@ -23,7 +23,7 @@ Public Class HybridConfig
 	End Sub
 
 	Public Sub UseIniFile(ByVal strIniFile As String, ByVal strSection As String)
-		' The key is dropped here without being closed.
+		If Not m_rKey Is Nothing Then m_rKey.Close()
 		m_rKey = Nothing
 		OpenIniFile(strIniFile, strSection)
 	End Sub

@@ -24,6 +24,14 @@ Public Class MainWindowTests
 
     ''' <summary>Stores the settings (registry, or the INI file as /O uses it) and starts the program's main window.</summary>
     Private Shared Function Start(useIni As Boolean, ParamArray settings() As Object) As MainWindow
+        Store(useIni, settings)
+        Dim mw As MainWindow = Global.CaptureSaveAs.My.MyProject.Forms.MainWindow
+        mw.bUseIni = useIni
+        mw.Show()
+        Return mw
+    End Function
+
+    Private Shared Sub Store(useIni As Boolean, ParamArray settings() As Object)
         Dim cfg As New HybridConfig
         If useIni Then
             cfg.OpenIniFile(MainWindow.strIniName, MainWindow.strIniSection)
@@ -38,11 +46,7 @@ Public Class MainWindowTests
             End If
         Next
         cfg.Close()
-        Dim mw As MainWindow = Global.CaptureSaveAs.My.MyProject.Forms.MainWindow
-        mw.bUseIni = useIni
-        mw.Show()
-        Return mw
-    End Function
+    End Sub
 
     Private Shared Function Run(arg As String) As Process
         Return Process.Start(New ProcessStartInfo("mono", """" & GetType(MainWindow).Assembly.Location & """ " & arg) With {.UseShellExecute = False})
@@ -154,21 +158,37 @@ Public Class MainWindowTests
     Public Sub SwitchesAndHotkeyReachTheRunningInstance()
         Dim mw = Start(False, "FileNameBase", "/tmp/shots/Base-", "boolNoShow", 1,
                        "bolHotkeyPSCtrl", 1, "bolHotkeyPSShift", 1, "intHotkeyPSKeycd", &H50)
-        ' /P toggles the pause; /P:ON turns capturing on, /P:OFF turns it off (pauses).
+        ' /P toggles the pause; /P:ON pauses, /P:OFF ends the pause.
         Dim switches = {"/P", "/P:ON", "/P:OFF"}
-        Dim paused = {True, False, True}
+        Dim paused = {True, True, False}
         For i As Integer = 0 To 2
             Dim expected = paused(i)
             Run(switches(i)).WaitForExit(20000)
             Assert.True(WaitFor(Function() MainWindow.bPause = expected), switches(i))
         Next
         Process.Start("xdotool", "key ctrl+shift+p").WaitForExit()
-        Assert.True(WaitFor(Function() Not MainWindow.bPause))
+        Assert.True(WaitFor(Function() MainWindow.bPause))
         mw.miExit.PerformClick()
 
         Dim running = Run("")
         Assert.True(WaitFor(Function() MainWindow.FindWindow(Nothing, "CaptureSaveAs - WaitWindow0") <> IntPtr.Zero, 20000))
         Run("/X").WaitForExit(20000)
+        Assert.True(running.WaitForExit(10000))
+    End Sub
+
+    <Theory>
+    <InlineData("/P:ON", False)>
+    <InlineData("/P:OFF", True)>
+    Public Sub PauseSwitchWithNoInstanceRunningStartsPausedOnlyWhenOn(switch As String, captures As Boolean)
+        Store(False, "FileNameBase", "/tmp/shots/Base-", "AddDateTime", 0, "AddNumber", 0, "boolNoShow", 1)
+        Dim running = Run(switch)
+        Try
+            Assert.True(WaitFor(Function() MainWindow.FindWindow(Nothing, "CaptureSaveAs - WaitWindow0") <> IntPtr.Zero, 20000))
+            Clipboard.SetImage(New Bitmap(8, 8))
+            Assert.Equal(captures, WaitFor(Function() MainWindow.FindWindow(Nothing, "CaptureSaveAs - Base-.jpg") <> IntPtr.Zero, 3000))
+        Finally
+            Run("/X").WaitForExit(20000)
+        End Try
         Assert.True(running.WaitForExit(10000))
     End Sub
 End Class
