@@ -165,7 +165,7 @@ Public Class MainWindow
     Public Shared modeJP As Boolean = True
     Private Sub MainWindow_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim env As String = System.Environment.GetEnvironmentVariable("CSA_LANG")
-        Dim strDeadFileName As String
+        Dim strExeFileName As String
         Dim strNewFile As String = Nothing
         ' CSA_LANG=JA forces Japanese and any other value forces English. When it is unset, a UI
         ' culture starting with "ja" keeps Japanese (modeJP starts True) and every other culture
@@ -260,11 +260,11 @@ Public Class MainWindow
         End If
         CommandLineArgs = Nothing
 
-        strDeadFileName = System.Reflection.Assembly.GetExecutingAssembly.Location
-        If strDeadFileName.Length >= 6 AndAlso String.Compare(strDeadFileName.Substring(strDeadFileName.Length - 6, 6), "_o.exe", True) = 0 Then
+        strExeFileName = System.Reflection.Assembly.GetExecutingAssembly.Location
+        If strExeFileName.Length >= 6 AndAlso String.Compare(strExeFileName.Substring(strExeFileName.Length - 6, 6), "_o.exe", True) = 0 Then
             bUseIni = True
         End If
-        strDeadFileName = Nothing
+        strExeFileName = Nothing
 
         ' This check comes after the command-line switches, so /X and /P can signal a running
         ' instance and exit first. Any other start while an instance is running shows DblBoot and
@@ -639,14 +639,14 @@ Public Class MainWindow
                     For Each UniqueNumber As ULong In CaptureWindowPool.Keys
                         MaxSession = UniqueNumber
                     Next
-                    Dim NewCaptureWindow As New CaptureWindow
-                    NewCaptureWindow = CaptureWindowPool(MaxSession)
+                    Dim LastCaptureWindow As New CaptureWindow
+                    LastCaptureWindow = CaptureWindowPool(MaxSession)
                     Dim SameFile As Boolean
-                    NewCaptureWindow.loadImage(Now, SameFile)
-                    NewCaptureWindow.Show()
-                    NewCaptureWindow.TopMost = True
-                    NewCaptureWindow.Refresh()
-                    NewCaptureWindow.TopMost = False
+                    LastCaptureWindow.loadImage(Now, SameFile)
+                    LastCaptureWindow.Show()
+                    LastCaptureWindow.TopMost = True
+                    LastCaptureWindow.Refresh()
+                    LastCaptureWindow.TopMost = False
                 Else
                     Dim NewCaptureWindow As New CaptureWindow
                     NewCaptureWindow.ulPrivateNumber = ulPrivateNumber
@@ -689,11 +689,11 @@ Public Class MainWindow
     End Sub
 
     Private Sub NotifyIcon1_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles NotifyIcon1.MouseClick
-        Dim NewCaptureWindow As CaptureWindow
-        For Each NewCaptureWindow In CaptureWindowPool.Values
-            NewCaptureWindow.TopMost = True
-            NewCaptureWindow.Refresh()
-            NewCaptureWindow.TopMost = False
+        Dim OpenCaptureWindow As CaptureWindow
+        For Each OpenCaptureWindow In CaptureWindowPool.Values
+            OpenCaptureWindow.TopMost = True
+            OpenCaptureWindow.Refresh()
+            OpenCaptureWindow.TopMost = False
         Next
     End Sub
 
