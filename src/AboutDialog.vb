@@ -5,8 +5,7 @@ Public Class AboutDialog
     Private Sub AboutDialog_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Yu Gothic UI applies only in Japanese mode on OS major version 10 or later.
         If MainWindow.modeJP AndAlso Environment.OSVersion.Version.Major >= 10 Then
-            Dim f As Font = New Font("Yu Gothic UI", 9)
-            Me.Font = f
+            Me.Font = New Font("Yu Gothic UI", 9)
         End If
         Dim fvi As FileVersionInfo = FileVersionInfo.GetVersionInfo(Assembly.GetExecutingAssembly().Location)
         Dim yubi As String = ""

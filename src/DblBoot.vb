@@ -5,9 +5,7 @@ Public Class DblBoot
         ' Switches to Yu Gothic UI only in Japanese mode on Windows major version 10 or later;
         ' otherwise the resource font stays.
         If MainWindow.modeJP AndAlso Environment.OSVersion.Version.Major >= 10 Then
-            Const msuigothic As String = "Yu Gothic UI"
-            Dim MainFont As New Font(msuigothic, 9)
-            Me.Font = MainFont
+            Me.Font = New Font("Yu Gothic UI", 9)
         End If
         'システムアイコンをあらかじめ描画しておく
         Dim bmpSys As New Bitmap(PictureBox1.Width, PictureBox1.Height)

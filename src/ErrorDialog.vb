@@ -29,9 +29,7 @@ Public Class ErrorDialog
     Private Sub ErrorDialog_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
 
         If MainWindow.modeJP AndAlso Environment.OSVersion.Version.Major >= 10 Then
-            Const msuigothic As String = "Yu Gothic UI"
-            Dim MainFont As New Font(msuigothic, 9)
-            Me.Font = MainFont
+            Me.Font = New Font("Yu Gothic UI", 9)
         End If
 
         'システムアイコンをあらかじめ描画しておく

@@ -115,7 +115,7 @@ Public Class MainWindow
 
         Dim ver As FileVersionInfo = FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location)
         ' Minor and build parts are joined without a separator, so 2, 1, 3 gives "2.13".
-        strVersion = "" & ver.FileMajorPart & "." & ver.FileMinorPart & ver.FileBuildPart & ""
+        strVersion = ver.FileMajorPart & "." & ver.FileMinorPart & ver.FileBuildPart
     End Sub
 
     ''' <summary>
@@ -195,8 +195,7 @@ Public Class MainWindow
         End If
 
         If modeJP AndAlso System.Environment.OSVersion.Version.Major >= 10 Then
-            Dim Font As New Font("Yu Gothic UI", 9)
-            Me.Font = Font
+            Me.Font = New Font("Yu Gothic UI", 9)
         End If
 
         Dim CommandLineArgs() As String = System.Environment.GetCommandLineArgs()
@@ -296,12 +295,12 @@ Public Class MainWindow
                 Call Config.OpenRegKey(Registry.CurrentUser.OpenSubKey(strRegName))
             End If
             With Config
-                bolShosai = CBool(.GetBolValue("Shosai", False))
+                bolShosai = .GetBolValue("Shosai", False)
 
                 strFileName = .GetStrValue("FileNameBase", "")
                 strFileName2 = .GetStrValue("FileNameFormat", "")
-                bAddDateTime = CBool(.GetBolValue("AddDateTime", True))
-                bAddNumber = CBool(.GetBolValue("AddNumber", True))
+                bAddDateTime = .GetBolValue("AddDateTime", True)
+                bAddNumber = .GetBolValue("AddNumber", True)
 
                 ' Stored values 1 and 2 select PNG and BMP. Any other value, including a missing
                 ' one, falls back to JPEG.
@@ -351,26 +350,26 @@ Public Class MainWindow
                 If intJpegQuality < 1 OrElse 100 < intJpegQuality Then intJpegQuality = 80
                 intDelay = .GetIntValue("Delay", 0)
 
-                bolDrawDT_DateTime = CBool(.GetBolValue("bolDrawDT_DateTime", False))
+                bolDrawDT_DateTime = .GetBolValue("bolDrawDT_DateTime", False)
                 intDrawDT_Place = .GetIntValue("intDrawDT_Place", 8)
                 If intDrawDT_Place < 0 OrElse 8 < intDrawDT_Place Then intDrawDT_Place = 8
-                strDrawDT_Format = CStr(.GetStrValue("strDrawDT_Format", "<%t4y>/<%t0m>/<%t0d> <%t0h>:<%t0n>:<%t0s>"))
-                strDrawDT_FontName = CStr(.GetStrValue("strDrawDT_FontName", ""))
+                strDrawDT_Format = .GetStrValue("strDrawDT_Format", "<%t4y>/<%t0m>/<%t0d> <%t0h>:<%t0n>:<%t0s>")
+                strDrawDT_FontName = .GetStrValue("strDrawDT_FontName", "")
                 intDrawDT_FontSize = .GetIntValue("intDrawDT_FontSize", 10)
                 If intDrawDT_FontSize < 6 OrElse 72 < intDrawDT_FontSize Then intDrawDT_FontSize = 10
-                bolDrawDT_FontBold = CBool(.GetBolValue("bolDrawDT_FontBold", False))
-                bolDrawDT_FontItalic = CBool(.GetBolValue("bolDrawDT_FontItalic", False))
-                bolDrawDT_FontUnderline = CBool(.GetBolValue("bolDrawDT_FontUnderline", False))
-                bolDrawDT_FontStrikeout = CBool(.GetBolValue("bolDrawDT_FontStrikeout", False))
+                bolDrawDT_FontBold = .GetBolValue("bolDrawDT_FontBold", False)
+                bolDrawDT_FontItalic = .GetBolValue("bolDrawDT_FontItalic", False)
+                bolDrawDT_FontUnderline = .GetBolValue("bolDrawDT_FontUnderline", False)
+                bolDrawDT_FontStrikeout = .GetBolValue("bolDrawDT_FontStrikeout", False)
                 intDrawDT_FontColor = .GetIntValue("intDrawDT_FontColor", -16777216)
-                bolDrawDT_BackFillColor = CBool(.GetBolValue("bolDrawDT_BackFillColor", False))
+                bolDrawDT_BackFillColor = .GetBolValue("bolDrawDT_BackFillColor", False)
                 intDrawDT_BGColor = .GetIntValue("intDrawDT_BGColor", -1)
 
-                boolNoShow = CBool(.GetBolValue("boolNoShow", False))
+                boolNoShow = .GetBolValue("boolNoShow", False)
 
-                bolHotkeyPSShift = CBool(.GetBolValue("bolHotkeyPSShift", False))
-                bolHotkeyPSCtrl = CBool(.GetBolValue("bolHotkeyPSCtrl", False))
-                bolHotkeyPSAlt = CBool(.GetBolValue("bolHotkeyPSAlt", False))
+                bolHotkeyPSShift = .GetBolValue("bolHotkeyPSShift", False)
+                bolHotkeyPSCtrl = .GetBolValue("bolHotkeyPSCtrl", False)
+                bolHotkeyPSAlt = .GetBolValue("bolHotkeyPSAlt", False)
                 intHotkeyPSKeycd = .GetIntValue("intHotkeyPSKeycd", 0)
                 If 0 <> intHotkeyPSKeycd Then
                     Dim keymod As Integer = 0
@@ -639,8 +638,7 @@ Public Class MainWindow
                     For Each UniqueNumber As ULong In CaptureWindowPool.Keys
                         MaxSession = UniqueNumber
                     Next
-                    Dim LastCaptureWindow As New CaptureWindow
-                    LastCaptureWindow = CaptureWindowPool(MaxSession)
+                    Dim LastCaptureWindow As CaptureWindow = CaptureWindowPool(MaxSession)
                     Dim SameFile As Boolean
                     LastCaptureWindow.loadImage(Now, SameFile)
                     LastCaptureWindow.Show()
