@@ -8,10 +8,10 @@ Public Class AboutDialog
             Me.Font = New Font("Yu Gothic UI", 9)
         End If
         Dim fvi As FileVersionInfo = FileVersionInfo.GetVersionInfo(Assembly.GetExecutingAssembly().Location)
-        Dim yubi As String = ""
+        Dim strBetaVer As String = MainWindow.strBetaVer
         If Not MainWindow.modeJP Then
-            yubi = yubi.Replace("β", "beta")
-            yubi = yubi.Replace("α", "alpha")
+            strBetaVer = strBetaVer.Replace("β", "beta")
+            strBetaVer = strBetaVer.Replace("α", "alpha")
         End If
         ' The assembly must carry AssemblyTitle; without it asmt is Nothing and the next line
         ' throws.
@@ -21,7 +21,7 @@ Public Class AboutDialog
                   AssemblyTitleAttribute)
         ' Minor and build parts are joined with no separator, so file version 2.1.5 shows as
         ' "2.15".
-        lblSoftwareNameVer.Text = asmt.Title & " version " & fvi.FileMajorPart & "." & fvi.FileMinorPart & fvi.FileBuildPart & yubi
+        lblSoftwareNameVer.Text = asmt.Title & " version " & fvi.FileMajorPart & "." & fvi.FileMinorPart & fvi.FileBuildPart & strBetaVer
         Dim asmc As System.Reflection.AssemblyCopyrightAttribute =
             CType(Attribute.GetCustomAttribute(
                 Assembly.GetExecutingAssembly, GetType(AssemblyCopyrightAttribute)),

@@ -111,7 +111,7 @@ Public Class MainWindow
         strSoftwareTitle = ta.Title
 
         Dim ca As AssemblyCopyrightAttribute = CType(System.Attribute.GetCustomAttribute(System.Reflection.Assembly.GetExecutingAssembly(), GetType(System.Reflection.AssemblyCopyrightAttribute)), AssemblyCopyrightAttribute)
-        strCopyright = ca.Copyright & vbCrLf + vbCrLf + "https://www.bradavo.org/"
+        strCopyright = ca.Copyright & vbCrLf + vbCrLf + strURL
 
         Dim ver As FileVersionInfo = FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location)
         ' Minor and build parts are joined without a separator, so 2, 1, 3 gives "2.13".
@@ -304,10 +304,10 @@ Public Class MainWindow
 
                 ' Stored values 1 and 2 select PNG and BMP. Any other value, including a missing
                 ' one, falls back to JPEG.
-                Select Case .GetIntValue("SaveFormat", 0)
-                    Case 1
+                Select Case .GetIntValue("SaveFormat", cJpeg)
+                    Case cPng
                         intFormat = cPng
-                    Case 2
+                    Case cBmp
                         intFormat = cBmp
                     Case Else
                         intFormat = cJpeg
