@@ -712,7 +712,6 @@ Public Class MainWindow
         ' Builds the name a save would produce at this moment, only to find its folder. For
         ' example, base "D:\Shots\Base-" opens "D:\Shots".
         Dim timeNow As Date = Now
-        Dim len As Integer = 0
         Dim bolMakeUnique As Boolean = False
         Try
             Dim strResult As StringBuilder
@@ -720,12 +719,10 @@ Public Class MainWindow
                 strResult = New StringBuilder(strFileName)
                 If bAddDateTime Then
                     strResult.Append(timeNow.ToString("yyyyMMdd-HHmmss-"))
-                    len = len + 16
                 End If
                 If bAddNumber Then
                     strResult.Append(intNumber.ToString("D8"))
                     bolMakeUnique = True
-                    len = len + 8
                 End If
             Else
                 strResult = New StringBuilder(CaptureWindow.makeFormat(strFileName2, timeNow, bolMakeUnique))
