@@ -69,7 +69,7 @@ Public Class Form1
         chkDrawDT.Checked = MainWindow.bolDrawDT_DateTime
         txtDTFormat.Text = MainWindow.strDrawDT_Format
         SetItems(cmbPlace, "左上,上,右上,左,中央,右,左下,下,右下", "Top left,Top,Top right,Left,Center,Right,Bottom left,Bottom,Bottom right", MainWindow.intDrawDT_Place)
-        fntDT = New Font(MainWindow.strDrawDT_FontName, MainWindow.intDrawDT_FontSize, If(MainWindow.bolDrawDT_FontBold, FontStyle.Bold, FontStyle.Regular) Or If(MainWindow.bolDrawDT_FontItalic, FontStyle.Italic, FontStyle.Regular) Or If(MainWindow.bolDrawDT_FontUnderline, FontStyle.Underline, FontStyle.Regular) Or If(MainWindow.bolDrawDT_FontStrikeout, FontStyle.Strikeout, FontStyle.Regular))
+        fntDT = CaptureWindow.DrawDTFont()
         ShowFont()
         lblFontColor.BackColor = Color.FromArgb(MainWindow.intDrawDT_FontColor)
         chkBackFill.Checked = MainWindow.bolDrawDT_BackFillColor
