@@ -32,6 +32,11 @@ Xvfb -displayfd 3 -screen 0 1280x1024x24 3>"$work/display" 2>/dev/null &
 xvfb=$!
 trap 'kill $xvfb 2>/dev/null; rm -rf "$work"' EXIT
 while [ ! -s "$work/display" ]; do sleep 0.1; done
+# A notification area, as the program has at a real start: the tray icon docks into it.
+DISPLAY=:$(cat "$work/display") trayer --edge bottom --align right --widthtype request --height 24 --transparent false >/dev/null 2>&1 &
+tray=$!
+trap 'kill $tray $xvfb 2>/dev/null; rm -rf "$work"' EXIT
+sleep 1
 mkdir "$work/home"
 set +e
 (cd "$work/home" && HOME=$PWD DISPLAY=:$(cat "$work/display") MONO_IOMAP=all \

@@ -612,6 +612,9 @@ Public Class MainWindow
                 miPause_Click(Nothing, Nothing)
 
                 m.Result = IntPtr.Zero
+            Case WM_DESTROY
+                NotifyIcon1.Dispose()
+                MyBase.WndProc(m)
             Case Else
                 MyBase.WndProc(m)
         End Select

@@ -161,9 +161,10 @@ Public Class MainWindowTests
         ' /P toggles the pause; /P:ON pauses, /P:OFF ends the pause.
         Dim switches = {"/P", "/P:ON", "/P:OFF"}
         Dim paused = {True, True, False}
+        ' Each switch process, and the instance that /X ends, exits cleanly (code 0).
         For i As Integer = 0 To 2
             Dim expected = paused(i)
-            Run(switches(i)).WaitForExit(20000)
+            AssertEnds(Run(switches(i)), 20000)
             Assert.True(WaitFor(Function() MainWindow.bPause = expected), switches(i))
         Next
         Process.Start("xdotool", "key ctrl+shift+p").WaitForExit()
@@ -172,8 +173,15 @@ Public Class MainWindowTests
 
         Dim running = Run("")
         Assert.True(WaitFor(Function() MainWindow.FindWindow(Nothing, "CaptureSaveAs - WaitWindow0") <> IntPtr.Zero, 20000))
-        Run("/X").WaitForExit(20000)
-        Assert.True(running.WaitForExit(10000))
+        AssertEnds(Run("/X"), 20000)
+        AssertEnds(running, 10000)
+    End Sub
+
+    Private Shared Sub AssertEnds(p As Process, ms As Integer)
+        Dim ended = p.WaitForExit(ms)
+        If Not ended Then p.Kill()
+        Assert.True(ended, "still running")
+        Assert.Equal(0, p.ExitCode)
     End Sub
 
     <Theory>
